@@ -37,6 +37,8 @@ Public Class Form1
     Private selectingFileNumber As Integer
     Private SelectedFolder As String = ""
     Private picLockF As Boolean
+    Private frmPictureSize As Size
+    Private frmPictureSplitterDistance As Integer
 
     Public Sub New()
         InitializeComponent()
@@ -358,6 +360,16 @@ Public Class Form1
 
     Private Sub picThumbnail_click(sender As Object, e As EventArgs)
         showPictureForm(NearP, sender.tag)
+    End Sub
+
+    ''' <summary>
+    ''' 写真ウィンドウを開く。大きさと分割位置は次回に引き継ぐ
+    ''' </summary>
+    Private Sub showPictureForm(ByVal PicNumbers() As Integer, ByVal index As Integer)
+        Dim picForm As New frmPicture
+        picForm.ShowDialog(Me, pictureFileList, PicNumbers, index, frmPictureSize, frmPictureSplitterDistance)
+        picForm.getResults(frmPictureSize, frmPictureSplitterDistance)
+        picForm.Dispose()
     End Sub
 
     Private Sub showMultiThumbnail(ByVal MousePos As Point)
@@ -747,6 +759,31 @@ Public Class Form1
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
 
+    End Sub
+
+    Private Sub Form1_Load(sender As Object, e As EventArgs)
+        '緯度経度、背景タイルと同じメルカトル図法
+        MapData = New clsMapData
+        MapData.Map.Zahyo.Mode = enmZahyo_mode_info.Zahyo_Ido_Keido
+        MapData.Map.Zahyo.Projection = enmProjection_Info.prjMercator
+
+        '全体の範囲は日本(経度122～154、緯度20～46)
+        Dim JapanRect As New RectangleF(spatial.Get_Converted_XY(New PointF(122, 46), MapData.Map), New SizeF(0, 0))
+        JapanRect = spatial.Get_Circumscribed_Rectangle(spatial.Get_Converted_XY(New PointF(154, 20), MapData.Map), JapanRect)
+        ScrData.init(picMap, New ScreenMargin(10, 10, 10, 10), JapanRect, False)
+        ScrData.ScrRectangle = JapanRect
+
+        '方向マーカー(上向き＝北、100でpicMarkerSize)
+        DirMarker = {New Point(0, -100), New Point(50, 60), New Point(0, 30), New Point(-50, 60)}
+        picMapImageOperation = New clsPictureBoxDragOrWheelImageChange(picMap)
+        mousePointingSituation = mousePointingSituations.up
+        picMap.AllowDrop = True
+
+        Me.Tag = "OFF"
+        cboBackImage.Items.AddRange({"地理院地図（標準地図）", "電子国土基本図（オルソ画像）", "国土画像情報（第一期：1974～1978年撮影）", "オープンストリートマップ"})
+        cboBackImage.SelectedIndex = 0
+        Me.Tag = ""
+        printMap()
     End Sub
 
     Private Sub Form1_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize

@@ -289,6 +289,18 @@ Partial Public Structure Screen_info
     End Sub
 
     ''' <summary>
+    ''' 表示範囲ScrViewがマージンを除いたピクチャボックスに収まるよう中央に合わせて倍率を決める
+    ''' </summary>
+    Public Sub Set_PictureBox_and_CulculateMul(ByRef picturebox As PictureBox)
+        Dim W As Single = picturebox.Width - Screen_Margin.Left - Screen_Margin.Right
+        Dim H As Single = picturebox.Height - Screen_Margin.Top - Screen_Margin.Bottom
+        ScreenMG.Mul = Math.Min(W / ScrView.Width, H / ScrView.Height)
+        ScreenMG.Xplus = Screen_Margin.Left + (W - ScrView.Width * ScreenMG.Mul) / 2
+        ScreenMG.YPlus = Screen_Margin.Top + (H - ScrView.Height * ScreenMG.Mul) / 2
+        MapScreen_Scale = New Rectangle(0, 0, picturebox.Width, picturebox.Height)
+    End Sub
+
+    ''' <summary>
     ''' ディスプレイ上の合計座標長と地図データ上の座標長の比
     ''' </summary>
     ''' <remarks></remarks>

@@ -333,6 +333,19 @@ Partial Public Class clsBase
         Tile.TileCode = enmTilePattern.Blank
         Return Tile
     End Function
+    ''' <summary>
+    ''' タイル(塗りつぶし)の項目を全て初期化します
+    ''' </summary>
+    Public Shared Function Tile() As Tile_Property
+        Tile.TileCode = enmTilePattern.Paint
+        Tile.Line = clsBase.Line
+        Tile.Density = 1
+        Tile.BGColFlag = False
+        Tile.BGCOLOR.setColor(Color.White)
+        ' The tile mark takes the same defaults as Line() gives the cross-line marks.
+        Tile.TileMark = Tile.Line.CrossLine.XLineParts0.TileMark
+        Return Tile
+    End Function
     Public Shared Function Arrow() As Arrow_Data
         ' There is no Return statement. The fields set on the implicit return variable Arrow are
         ' what the caller receives, so an Exit Function placed earlier would return only the

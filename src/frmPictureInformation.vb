@@ -133,6 +133,16 @@ Public Class frmPictureInformation
         showPictureThumbnail(num)
     End Sub
 
+    ' サムネイルのクリックで選択中の写真を表示
+    Private Sub picThumbs_Click(sender As Object, e As EventArgs)
+        If ListView1.SelectedItems.Count = 0 Then
+            Return
+        End If
+        Dim picForm As New frmPicture
+        picForm.ShowDialog(Me, pictureFileList, New Integer() {Val(ListView1.SelectedItems(0).Text) - 1}, 0, New Size(0, 0), 0)
+        picForm.Dispose()
+    End Sub
+
     ' サムネイル画像を表示
     Private Sub showPictureThumbnail(ByVal n As Integer)
         Dim bmp As Bitmap
