@@ -1,6 +1,6 @@
 Public Class frmVersionInfo
     Private Sub frmVersionInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        With My.Application.Info
+        With New ApplicationServices.AssemblyInfo(Reflection.Assembly.GetExecutingAssembly())
             lblTitle.Text = .Title
             lblVersion.Text = "バージョン " & .Version.ToString
             lblCopyright.Text = .Copyright
