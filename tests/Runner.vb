@@ -50,7 +50,10 @@ Module Runner
     Private Function CommandLineChild() As Integer
         Dim f As New Form1
         f.Show()
-        Pump(1500)
+        Dim until As Date = Now.AddSeconds(20)
+        Do While Messages.Count = 0 AndAlso Now < until
+            Pump(100)
+        Loop
         Console.WriteLine(GetF(f, "pictureFileNum") & " " & String.Join("|", Messages))
         Return If(GetF(f, "pictureFileNum") = 3, 0, 1)
     End Function
