@@ -349,12 +349,10 @@ Public Class Tests
     Public Shared Sub Tiles_FailedTileStaysBlankOthersDrawn()
         ClearTileCache()
         Dim f As Form1 = NewForm1("tokyo")
-        Dim img As Bitmap = CType(Ctl(f, "picMap"), PictureBox).Image
-        Dim z As Integer = TileRequests.Last.Split("/"c)(0)
         FailTile = TileRequests.Last
         ClearTileCache()
         CallM(f, "printMap")
-        img = CType(Ctl(f, "picMap"), PictureBox).Image
+        Dim img As Bitmap = CType(Ctl(f, "picMap"), PictureBox).Image
         Dim drawn As Integer = 0, blank As Integer = 0
         For px As Integer = 0 To img.Width - 1 Step 16
             For py As Integer = 0 To img.Height - 1 Step 16
