@@ -80,7 +80,8 @@ Public Class clsTileMapService
         Dim fileName As String = Path.Combine(CacheFolder, DataSet.FolderName, z.ToString, x.ToString, y & Path.GetExtension(url))
         Try
             Dim data() As Byte
-            If File.Exists(fileName) Then
+            Dim cached As Boolean = File.Exists(fileName)
+            If cached Then
                 data = File.ReadAllBytes(fileName)
             Else
                 'サーバーの指定(PICMAP_TILE_SERVER)があればスキームとホストを置き換える
@@ -91,7 +92,7 @@ Public Class clsTileMapService
                 End Using
             End If
             Dim img As Image = Image.FromStream(New MemoryStream(data))
-            If File.Exists(fileName) = False Then
+            If Not cached Then
                 Directory.CreateDirectory(Path.GetDirectoryName(fileName))
                 File.WriteAllBytes(fileName, data)
             End If
