@@ -66,11 +66,11 @@ Public Class Form1
             retExif.time = Date.MinValue
         Else
             cPropItem = bmp.PropertyItems(m)
-            ' ASCtoStr drops the NUL terminator, which ParseExact would otherwise reject.
+            ' ASCtoStr drops the NUL terminator, which TryParseExact would otherwise reject.
             Dim mt As String = ASCtoStr(cPropItem.Value)
-            ' EXIF dates use colons in the date part. ParseExact throws FormatException on any
-            ' other layout.
-            retExif.time = Date.ParseExact(mt, "yyyy:MM:dd HH:mm:ss", Nothing)
+            ' EXIF dates use colons in the date part. Any other layout, such as a blank-filled
+            ' date, leaves Date.MinValue, the same as a missing date.
+            Date.TryParseExact(mt, "yyyy:MM:dd HH:mm:ss", Nothing, Globalization.DateTimeStyles.None, retExif.time)
         End If
 
         m = Array.IndexOf(nsdr, &H10F)  'EXIFタグ メーカー名
@@ -578,7 +578,9 @@ Public Class Form1
         ' AndAlso skips tile drawing when the background is hidden. A False result means no tiles
         ' were drawn at this scale, so a hint to zoom in is written instead.
         If TileMapView.Visible = True AndAlso TileMap.PrintTMS(mg, TileMapView.TileMapDataSet, TileMapView.AlphaValue, MapData, ScrData) = False Then
-            mg.DrawString(cboBackImage.Text & "を表示するには、さらに拡大してください。", New Font(Me.Font.FontFamily, 15, FontStyle.Bold, GraphicsUnit.Pixel), Brushes.Blue, 10.0!, 10.0!)
+            Using hintFont As New Font(Me.Font.FontFamily, 15, FontStyle.Bold, GraphicsUnit.Pixel)
+                mg.DrawString(cboBackImage.Text & "を表示するには、さらに拡大してください。", hintFont, Brushes.Blue, 10.0!, 10.0!)
+            End Using
         End If
 
         For i = 0 To pictureFileNum - 1
@@ -945,6 +947,9 @@ Public Class Form1
                     .Dispose()
                 End With
             End If
+        Next
+        For Each lbl As Label In lblThumbnailTitle
+            lbl.Dispose()
         Next
 
         ReDim picThumbnailBox(0)

@@ -214,6 +214,7 @@ Partial Public Structure Screen_info
         ' least two points.
         If j = 1 Then
             M = True : j = j + 1
+            ReDim Preserve Points(1)
             Points(1) = Points(0)
         End If
         ReDim Preserve Points(j - 1)

@@ -107,12 +107,13 @@ Public Class clsListViewItemComparer
         Dim itemY As ListViewItem = DirectCast(y, ListViewItem)
 
         ' Column modes set? Then use this mode for sorting...
+        Dim sortMode As ComparerMode = _mode
         If _columnModes IsNot Nothing AndAlso _columnModes.Length > _column Then
-            _mode = _columnModes(_column)
+            sortMode = _columnModes(_column)
         End If
 
         ' Based on the mode, perform the actual comparison:
-        Select Case _mode
+        Select Case sortMode
             Case ComparerMode.String
                 ' Do string comparison:
                 result = [String].Compare(itemX.SubItems(_column).Text, itemY.SubItems(_column).Text)

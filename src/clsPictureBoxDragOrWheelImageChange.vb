@@ -31,7 +31,7 @@ Public Class clsPictureBoxDragOrWheelImageChange
             Dim sizeF0 As New SizeF(.Width * param, .Height * param)
 
             Dim rect As New Rectangle(New Point(CInt(pointF4.X), CInt(pointF4.Y)), New Size(CInt(sizeF0.Width), CInt(sizeF0.Height)))
-            graphics5.DrawImage(.Image, rect)
+            If .Image IsNot Nothing Then graphics5.DrawImage(.Image, rect)
 
             ' The old image is disposed only after DrawImage has read it; swapping these steps
             ' would draw from a disposed bitmap.
@@ -42,7 +42,6 @@ Public Class clsPictureBoxDragOrWheelImageChange
             .Refresh()
 
             graphics5.Dispose()
-            canvas5.Dispose()
         End With
 
         ' The view rectangle is rescaled around the point returned for the cursor. Each distance
@@ -89,7 +88,6 @@ Public Class clsPictureBoxDragOrWheelImageChange
         picMap.Image = canvasMain
         picMap.Refresh()
         g.Dispose()
-        canvasMain.Dispose()
     End Sub
 
     ''' <summary>
@@ -111,7 +109,6 @@ Public Class clsPictureBoxDragOrWheelImageChange
         picMap.Image = canvasMain
         picMap.Refresh()
         g.Dispose()
-        canvasMain.Dispose()
     End Sub
 
     Public Function GetBackCanvasGrapics() As Graphics
@@ -127,7 +124,6 @@ Public Class clsPictureBoxDragOrWheelImageChange
         picMap.Image = canvasSub
         picMap.Refresh()
         g.Dispose()
-        canvasSub.Dispose()
     End Sub
 
 

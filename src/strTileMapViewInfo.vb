@@ -136,7 +136,7 @@ Public Structure strTileMapViewInfo
    Public Enum enmMarkPrintType
        Mark = 0
        Word = 1
-       Picture = 1
+       Picture = 2
    End Enum
 
    Public Enum enmTilePattern

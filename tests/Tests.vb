@@ -47,11 +47,13 @@ Public Class Tests
         SetF(f, "SelectedFolder", DataDir)
         Handlers.Enqueue(Sub(d) ClickButton(d, "OK"))
         MenuItem(f, 0, 0).PerformClick()
-        Check(GetF(f, "pictureFileNum") = 3, "three photos with GPS")
-        Check(Messages.Last.Contains("処理したファイル数:4") AndAlso Messages.Last.Contains("画像ファイル数:3"), Messages.Last)
-        For Each p In Pictures(f).Take(3)
+        Check(GetF(f, "pictureFileNum") = 4, "four photos with GPS")
+        Check(Messages.Last.Contains("処理したファイル数:5") AndAlso Messages.Last.Contains("画像ファイル数:4"), Messages.Last)
+        For Each p In Pictures(f).Take(4)
             Check(p.Visible, "marker on screen: " & p.filename)
         Next
+        ' a blank-filled date reads as no date
+        Check(Pictures(f).Take(4).Any(Function(p) p.filename.EndsWith("blankdate.jpg") AndAlso p.Exif.time = Date.MinValue), "blank date")
     End Sub
 
     Public Shared Sub Job02_FolderWithoutGps_SaysNotFound()
@@ -93,6 +95,8 @@ Public Class Tests
         CallM(f, "picMap_MouseDown", Nothing, Mouse(New Point(300, 300), MouseButtons.Left))
         CallM(f, "picMap_MouseMove", Nothing, Mouse(New Point(280, 310), MouseButtons.Left))
         CallM(f, "picMap_MouseMove", Nothing, Mouse(New Point(250, 330), MouseButtons.Left))
+        Dim pic As PictureBox = Ctl(f, "picMap")
+        Check(pic.Image.Width = pic.Width, "dragged image shown")
         CallM(f, "picMap_MouseUp", Nothing, Mouse(New Point(250, 330), MouseButtons.Left))
         Dim after As Point = Pictures(f)(0).ScreenPosition
         Check(Math.Abs(after.X - before.X + 50) <= 1 AndAlso Math.Abs(after.Y - before.Y - 30) <= 1, "marker moved by the drag: " & before.ToString & " -> " & after.ToString)
@@ -318,6 +322,27 @@ Public Class Tests
         Dim hit() As Integer = CallM(f, "getNearestPicPoint", New Point(p.X + 19, p.Y))
         Check(hit IsNot Nothing AndAlso hit.Length = 1 AndAlso hit(0) = 1, "inside the radius")
         Check(CallM(f, "getNearestPicPoint", New Point(p.X + 20, p.Y)) Is Nothing, "outside the radius")
+    End Sub
+
+    Public Shared Sub DragOrWheel_ShownImageStaysUsable()
+        Dim pic As New PictureBox With {.Size = New Size(40, 30)}
+        Dim op As New clsPictureBoxDragOrWheelImageChange(pic)
+        Dim scr As New Screen_info
+        op.pictureBoxMouseWheel(New Point(10, 10), 120, scr)
+        Check(pic.Image.Width = 40, "wheel with no image yet")
+        op.pictureBoxMouseWheel(New Point(10, 10), -120, scr)
+        Check(pic.Image.Width = 40, "wheel")
+        op.getPictureImage()
+        op.setBackCanvasSamePosition()
+        Check(pic.Image.Width = 40, "same position")
+        op.setGraphics(op.GetBackCanvasGrapics())
+        Check(pic.Image.Width = 40, "background graphics")
+    End Sub
+
+    Public Shared Sub Screen_OnePointIsDoubled()
+        Dim scr As New Screen_info
+        Dim pts() As Point = scr.getSxSy(1, {New PointF(5, 5)}, False)
+        Check(pts.Length = 2 AndAlso pts(0) = pts(1), "two points")
     End Sub
 
     Public Shared Sub SortingSearch_GivesAddingIndexInAscendingOrder()
