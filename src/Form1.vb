@@ -49,7 +49,7 @@ Public Class Form1
     Private Function getExifProperty(ByVal FileName As String, ByRef thumbBmp As Bitmap) As strExifProperty
         Dim bmp As Bitmap
         Dim m As Integer
-        Dim nsdr() As Integer
+        Dim propertyIds() As Integer
         Dim cPropItem As System.Drawing.Imaging.PropertyItem
         Dim retExif As New strExifProperty
 
@@ -59,9 +59,9 @@ Public Class Form1
             retExif.GPSflag = False
             Return retExif
         End Try
-        nsdr = bmp.PropertyIdList
+        propertyIds = bmp.PropertyIdList
         retExif.Size = bmp.Size
-        m = Array.IndexOf(nsdr, &H9003)  'EXIFタグ 日付
+        m = Array.IndexOf(propertyIds, &H9003)  'EXIFタグ 日付
         If m = -1 Then
             retExif.time = Date.MinValue
         Else
@@ -73,7 +73,7 @@ Public Class Form1
             Date.TryParseExact(mt, "yyyy:MM:dd HH:mm:ss", Nothing, Globalization.DateTimeStyles.None, retExif.time)
         End If
 
-        m = Array.IndexOf(nsdr, &H10F)  'EXIFタグ メーカー名
+        m = Array.IndexOf(propertyIds, &H10F)  'EXIFタグ メーカー名
         If m = -1 Then
             retExif.MakerName = ""
         Else
@@ -81,7 +81,7 @@ Public Class Form1
             retExif.MakerName = ASCtoStr(cPropItem.Value)
         End If
 
-        m = Array.IndexOf(nsdr, &H110)  'EXIFタグ カメラモデル名
+        m = Array.IndexOf(propertyIds, &H110)  'EXIFタグ カメラモデル名
         If m = -1 Then
             retExif.ModelName = ""
         Else
@@ -89,7 +89,7 @@ Public Class Form1
             retExif.ModelName = ASCtoStr(cPropItem.Value)
         End If
 
-        m = Array.IndexOf(nsdr, &H112)  'EXIFタグ 方向
+        m = Array.IndexOf(propertyIds, &H112)  'EXIFタグ 方向
         If m = -1 Then
             retExif.Orientation = 1
         Else
@@ -101,7 +101,7 @@ Public Class Form1
         Dim LatDirection As String = ""
         ' Tag 1 is the latitude reference, "N" or "S". The longitude block below sets GPSflag
         ' again, so its final value follows whether tag 3 exists.
-        m = Array.IndexOf(nsdr, 1)
+        m = Array.IndexOf(propertyIds, 1)
         If m = -1 Then
             retExif.GPSflag = False
         Else
@@ -110,10 +110,10 @@ Public Class Form1
             cPropItem = bmp.PropertyItems(m)
             LatDirection = ASCtoStr(cPropItem.Value)
 
-            cPropItem = bmp.PropertyItems(Array.IndexOf(nsdr, 2))
-            Dim dD As Single = BytetoInt(cPropItem.Value, 0)
-            Dim dM As Single = BytetoInt(cPropItem.Value, 8)
-            Dim dS As Single = BytetoInt(cPropItem.Value, 16)
+            cPropItem = bmp.PropertyItems(Array.IndexOf(propertyIds, 2))
+            Dim dD As Single = RationalToSingle(cPropItem.Value, 0)
+            Dim dM As Single = RationalToSingle(cPropItem.Value, 8)
+            Dim dS As Single = RationalToSingle(cPropItem.Value, 16)
 
             ' Degrees, minutes and seconds are the rationals at offsets 0, 8 and 16. For example,
             ' 35°30'36" gives 35 + 30/60 + 36/3600 = 35.51.
@@ -123,7 +123,7 @@ Public Class Form1
 
         '経度方向(E:東経 W:西経)
         Dim LonDirection As String = ""
-        m = Array.IndexOf(nsdr, 3)
+        m = Array.IndexOf(propertyIds, 3)
         If m = -1 Then
             retExif.GPSflag = False
         Else
@@ -132,29 +132,29 @@ Public Class Form1
             cPropItem = bmp.PropertyItems(m)
             LonDirection = ASCtoStr(cPropItem.Value)
 
-            cPropItem = bmp.PropertyItems(Array.IndexOf(nsdr, 4))
-            Dim dD As Single = BytetoInt(cPropItem.Value, 0)
-            Dim dM As Single = BytetoInt(cPropItem.Value, 8)
-            Dim dS As Single = BytetoInt(cPropItem.Value, 16)
+            cPropItem = bmp.PropertyItems(Array.IndexOf(propertyIds, 4))
+            Dim dD As Single = RationalToSingle(cPropItem.Value, 0)
+            Dim dM As Single = RationalToSingle(cPropItem.Value, 8)
+            Dim dS As Single = RationalToSingle(cPropItem.Value, 16)
 
             retExif.LatLon.Longitude = dD + dM / 60.0! + dS / 3600.0!
             If LonDirection = "W" Then retExif.LatLon.Longitude = -retExif.LatLon.Longitude
         End If
 
         '高さ(海面からの高さ)
-        m = Array.IndexOf(nsdr, 6)
+        m = Array.IndexOf(propertyIds, 6)
         If m = -1 Then
             ' -9999 marks a missing value. printMarker and setThumbnailPosition test Direction
             ' against this same number.
             retExif.Altitude = -9999
         Else
             cPropItem = bmp.PropertyItems(m)
-            retExif.Altitude = BytetoInt(cPropItem.Value, 0)
+            retExif.Altitude = RationalToSingle(cPropItem.Value, 0)
         End If
 
         '撮影方向
         Dim DirectionNorthFlag As String = ""
-        m = Array.IndexOf(nsdr, 16)
+        m = Array.IndexOf(propertyIds, 16)
         If m = -1 Then
             retExif.Direction = -9999
         Else '0x10-0x11
@@ -162,12 +162,12 @@ Public Class Form1
             cPropItem = bmp.PropertyItems(m)
             DirectionNorthFlag = ASCtoStr(cPropItem.Value)
 
-            m = Array.IndexOf(nsdr, 17)
+            m = Array.IndexOf(propertyIds, 17)
             If m = -1 Then
                 retExif.Direction = -9999
             Else
                 cPropItem = bmp.PropertyItems(m)
-                retExif.Direction = BytetoInt(cPropItem.Value, 0)
+                retExif.Direction = RationalToSingle(cPropItem.Value, 0)
 
             End If
         End If
@@ -194,9 +194,9 @@ Public Class Form1
         getThumbBMP = New Bitmap(bmp, thSize.Width, thSize.Height)
     End Function
 
-    Private Function ASCtoStr(ByVal aaa As Byte()) As String
+    Private Function ASCtoStr(ByVal asciiBytes As Byte()) As String
         Dim retAns As String = ""
-        For Each a As Byte In aaa
+        For Each a As Byte In asciiBytes
             ' Every zero byte is skipped, not only a trailing one. Each other byte becomes one
             ' character.
             If a <> 0 Then retAns = retAns & Chr(a)
@@ -209,7 +209,7 @@ Public Class Form1
     ''' takes 8 bytes and the next starts at ofs + 8. A zero denominator gives infinity or NaN in
     ''' Single rather than an exception.
     ''' </summary>
-    Private Function BytetoInt(ByVal val As Byte(), ByVal ofs As Integer) As Single
+    Private Function RationalToSingle(ByVal val As Byte(), ByVal ofs As Integer) As Single
         Dim f As Single
         f = BitConverter.ToInt32(val, ofs)
         Dim fb As Single = BitConverter.ToInt32(val, ofs + 4)
@@ -502,20 +502,20 @@ Public Class Form1
         Dim bwh As Integer
         Dim pp As Point
 
-        Dim salary As Integer
+        Dim thumbDistance As Integer
         bwh = pic.Height + lbl.Height
         ' Half the diagonal of the picture-plus-label block, scaled by rratio. A 200×150 picture
         ' with a 20-pixel label gives sqrt(200²+170²)/2 ≈ 131, or 197 at ratio 1.5.
-        salary = Math.Sqrt(pic.Width ^ 2 + bwh ^ 2) / 2 * rratio
+        thumbDistance = Math.Sqrt(pic.Width ^ 2 + bwh ^ 2) / 2 * rratio
         ' Without a direction the block goes to 45° (67.5° at ratio 1.5), and the distance is not
         ' scaled.
         If rotate = -9999 Then
             rotate = 45 * rratio
-            salary = salary / rratio
+            thumbDistance = thumbDistance / rratio
         End If
         ' Starts straight above the marker, beyond its size, and turns by rotate so the thumbnail
         ' lies in the shooting direction.
-        pp = spatial.Trans2D(New Point(0, -salary - picMarkerSize), rotate)
+        pp = spatial.Trans2D(New Point(0, -thumbDistance - picMarkerSize), rotate)
 
         pp.Offset(centerP)  '座標軸の移動
         ' Moves from the block centre to its top-left corner.
@@ -959,7 +959,7 @@ Public Class Form1
 
 #End Region
 
-#Region "輸入関連-ラベル"
+#Region "Readme"
 
     Private Sub ReadmetxtRToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ReadmetxtRToolStripMenuItem.Click
         Try

@@ -2,9 +2,9 @@ Public Structure Start_End_Time_data
     Public StartTime As strYMD
     Public EndTime As strYMD
 
-    Sub New(ByVal StartTime As strYMD, ByVal StaEndTimertTime As strYMD)
+    Sub New(ByVal StartTime As strYMD, ByVal EndTime As strYMD)
         Me.StartTime = StartTime
-        Me.EndTime = StaEndTimertTime
+        Me.EndTime = EndTime
     End Sub
 
     Sub Reset()

@@ -131,16 +131,16 @@ Public Class clsListViewItemComparer
                 result = intX.CompareTo(intY)
             Case ComparerMode.Single
                 ' Compare the values of the subitems as Singles:
-                Dim intX As Single
+                Dim singleX As Single
                 ' As with Integer, unparsable text sorts as 0.
-                If Not Single.TryParse(itemX.SubItems(_column).Text, intX) Then
-                    intX = 0
+                If Not Single.TryParse(itemX.SubItems(_column).Text, singleX) Then
+                    singleX = 0
                 End If
-                Dim intY As Single
-                If Not Single.TryParse(itemY.SubItems(_column).Text, intY) Then
-                    intY = 0
+                Dim singleY As Single
+                If Not Single.TryParse(itemY.SubItems(_column).Text, singleY) Then
+                    singleY = 0
                 End If
-                result = intX.CompareTo(intY)
+                result = singleX.CompareTo(singleY)
             Case ComparerMode.DateTime
                 ' Compare the values of the subitems as DateTimes:
                 Dim dateX As DateTime

@@ -9,39 +9,39 @@ Public Class clsPictureBoxDragOrWheelImageChange
     Public Sub pictureBoxMouseWheel(ByVal CenterLocation As Drawing.Point,
                                     ByVal wheelDelta As Integer,
                                     ByRef ScrData As Screen_info)
-        Dim PlustEALUE As Single = 0.5
+        Dim PlusValue As Single = 0.5
 
         Dim param As Single
         ' A wheel delta of zero falls into the else branch and zooms in, so only negative turns
         ' zoom out. Param is 0.5 when zooming out and 2.0 when zooming in.
         If wheelDelta < 0 Then
-            param = 1.0F - (PlustEALUE)
+            param = 1.0F - (PlusValue)
         Else
-            param = 1.0F + (PlustEALUE * 2)
+            param = 1.0F + (PlusValue * 2)
         End If
         With picMap
-            Dim canvas5 As New Bitmap(.Width, .Height)
-            Dim graphics5 As Graphics = Graphics.FromImage(canvas5)
+            Dim canvas As New Bitmap(.Width, .Height)
+            Dim g As Graphics = Graphics.FromImage(canvas)
 
             ' This keeps the pixel under the cursor fixed. With center (100, 50) and param 2, the
             ' image is drawn at (-100, -50) at twice the size, so (100, 50) still lands on (100,
             ' 50).
-            Dim pointF4 As New PointF(CenterLocation.X - (CenterLocation.X * param),
+            Dim drawPoint As New PointF(CenterLocation.X - (CenterLocation.X * param),
                                       CenterLocation.Y - (CenterLocation.Y * param))
-            Dim sizeF0 As New SizeF(.Width * param, .Height * param)
+            Dim drawSize As New SizeF(.Width * param, .Height * param)
 
-            Dim rect As New Rectangle(New Point(CInt(pointF4.X), CInt(pointF4.Y)), New Size(CInt(sizeF0.Width), CInt(sizeF0.Height)))
-            If .Image IsNot Nothing Then graphics5.DrawImage(.Image, rect)
+            Dim rect As New Rectangle(New Point(CInt(drawPoint.X), CInt(drawPoint.Y)), New Size(CInt(drawSize.Width), CInt(drawSize.Height)))
+            If .Image IsNot Nothing Then g.DrawImage(.Image, rect)
 
             ' The old image is disposed only after DrawImage has read it; swapping these steps
             ' would draw from a disposed bitmap.
             If Not (.Image Is Nothing) Then
                 .Image.Dispose()
             End If
-            .Image = canvas5
+            .Image = canvas
             .Refresh()
 
-            graphics5.Dispose()
+            g.Dispose()
         End With
 
         ' The view rectangle is rescaled around the point returned for the cursor. Each distance

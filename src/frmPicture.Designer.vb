@@ -27,7 +27,7 @@ Partial Class frmPicture
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
         Me.pnlPicChange = New System.Windows.Forms.Panel()
         Me.btnNext = New System.Windows.Forms.Button()
-        Me.btnBeofre = New System.Windows.Forms.Button()
+        Me.btnBefore = New System.Windows.Forms.Button()
         Me.ListView1 = New System.Windows.Forms.ListView()
         CType(Me.PictureBox, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.SplitContainer1, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -73,7 +73,7 @@ Partial Class frmPicture
         'pnlPicChange
         '
         Me.pnlPicChange.Controls.Add(Me.btnNext)
-        Me.pnlPicChange.Controls.Add(Me.btnBeofre)
+        Me.pnlPicChange.Controls.Add(Me.btnBefore)
         Me.pnlPicChange.Dock = System.Windows.Forms.DockStyle.Top
         Me.pnlPicChange.Location = New System.Drawing.Point(0, 378)
         Me.pnlPicChange.Name = "pnlPicChange"
@@ -89,14 +89,14 @@ Partial Class frmPicture
         Me.btnNext.Text = "＞＞"
         Me.btnNext.UseVisualStyleBackColor = True
         '
-        'btnBeofre
+        'btnBefore
         '
-        Me.btnBeofre.Location = New System.Drawing.Point(13, 10)
-        Me.btnBeofre.Name = "btnBeofre"
-        Me.btnBeofre.Size = New System.Drawing.Size(50, 26)
-        Me.btnBeofre.TabIndex = 0
-        Me.btnBeofre.Text = "＜＜"
-        Me.btnBeofre.UseVisualStyleBackColor = True
+        Me.btnBefore.Location = New System.Drawing.Point(13, 10)
+        Me.btnBefore.Name = "btnBefore"
+        Me.btnBefore.Size = New System.Drawing.Size(50, 26)
+        Me.btnBefore.TabIndex = 0
+        Me.btnBefore.Text = "＜＜"
+        Me.btnBefore.UseVisualStyleBackColor = True
         '
         'ListView1
         '
@@ -137,5 +137,5 @@ Partial Class frmPicture
     Friend WithEvents ListView1 As System.Windows.Forms.ListView
     Friend WithEvents pnlPicChange As System.Windows.Forms.Panel
     Friend WithEvents btnNext As System.Windows.Forms.Button
-    Friend WithEvents btnBeofre As System.Windows.Forms.Button
+    Friend WithEvents btnBefore As System.Windows.Forms.Button
 End Class

@@ -132,7 +132,7 @@ Public Class frmPicture
         setListView()
 
         'Set Image
-        Dim bitmap1 As Bitmap
+        Dim bmp As Bitmap
         With pictureFileList(PrintPictureNumber(SelectedIndex))
             ' Frees the previous bitmap before loading the next, so only one image is held at a
             ' time.
@@ -142,7 +142,7 @@ Public Class frmPicture
             End If
 
             Try
-                bitmap1 = New Bitmap(.filename)
+                bmp = New Bitmap(.filename)
             Catch ex As Exception
                 MsgBox("ファイルが読み込めませんでした。" & vbCrLf & .filename, MsgBoxStyle.Exclamation)
                 ' The old image is already gone and the list already shows this file, so on
@@ -154,13 +154,13 @@ Public Class frmPicture
             Select Case .rotation
                 Case 0
                 Case 1
-                    bitmap1.RotateFlip(RotateFlipType.Rotate90FlipNone)
+                    bmp.RotateFlip(RotateFlipType.Rotate90FlipNone)
                 Case 2
-                    bitmap1.RotateFlip(RotateFlipType.Rotate180FlipNone)
+                    bmp.RotateFlip(RotateFlipType.Rotate180FlipNone)
                 Case 3
-                    bitmap1.RotateFlip(RotateFlipType.Rotate270FlipNone)
+                    bmp.RotateFlip(RotateFlipType.Rotate270FlipNone)
             End Select
-            PictureBox.Image = bitmap1
+            PictureBox.Image = bmp
         End With
     End Sub
 
@@ -221,7 +221,7 @@ Public Class frmPicture
         showPicture()
     End Sub
 
-    Private Sub btnBeofre_Click(sender As Object, e As EventArgs) Handles btnBeofre.Click
+    Private Sub btnBefore_Click(sender As Object, e As EventArgs) Handles btnBefore.Click
         SelectedIndex = SelectedIndex - 1
         If SelectedIndex = -1 Then
             SelectedIndex = PrintPictureNumber.Length - 1

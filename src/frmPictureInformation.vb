@@ -64,45 +64,45 @@ Public Class frmPictureInformation
 
         ' Only the first pictureFileNum entries are listed, even if the array is longer.
         For i As Integer = 0 To pictureFileNum - 1
-            Dim listViewItems As ListViewItem = New ListViewItem
+            Dim item As ListViewItem = New ListViewItem
 
-            With listViewItems
+            With item
                 .Text = (i + 1).ToString
 
                 With pictureFileList(i)
-                    listViewItems.SubItems.Add(System.IO.Path.GetFileName(.filename))
-                    listViewItems.SubItems.Add(.Exif.time.ToString())
+                    item.SubItems.Add(System.IO.Path.GetFileName(.filename))
+                    item.SubItems.Add(.Exif.time.ToString())
 
-                    listViewItems.SubItems.Add(.Exif.Size.Width)
-                    listViewItems.SubItems.Add(.Exif.Size.Height)
+                    item.SubItems.Add(.Exif.Size.Width)
+                    item.SubItems.Add(.Exif.Size.Height)
 
-                    listViewItems.SubItems.Add(.Exif.MakerName)
-                    listViewItems.SubItems.Add(.Exif.ModelName)
+                    item.SubItems.Add(.Exif.MakerName)
+                    item.SubItems.Add(.Exif.ModelName)
 
                     ' GPSフラグが立っている場合
                     If .Exif.GPSflag = True Then
-                        listViewItems.SubItems.Add(.Exif.LatLon.Latitude)
-                        listViewItems.SubItems.Add(.Exif.LatLon.Longitude)
-                        listViewItems.SubItems.Add(clsGeneric.getDirectionString(.Exif.Direction))
+                        item.SubItems.Add(.Exif.LatLon.Latitude)
+                        item.SubItems.Add(.Exif.LatLon.Longitude)
+                        item.SubItems.Add(clsGeneric.getDirectionString(.Exif.Direction))
                         '高度の値が異常な場合
                         If .Exif.Altitude <> -9999.0F Then
-                            listViewItems.SubItems.Add(.Exif.Altitude)
+                            item.SubItems.Add(.Exif.Altitude)
                         Else
-                            listViewItems.SubItems.Add("")
+                            item.SubItems.Add("")
                         End If
                     Else
                         ' Four blanks keep every row at eleven cells, the same as rows that have
                         ' GPS data.
-                        listViewItems.SubItems.Add("")
-                        listViewItems.SubItems.Add("")
-                        listViewItems.SubItems.Add("")
-                        listViewItems.SubItems.Add("")
+                        item.SubItems.Add("")
+                        item.SubItems.Add("")
+                        item.SubItems.Add("")
+                        item.SubItems.Add("")
                     End If
                 End With
             End With
 
             ' ListViewに追加
-            ListView1.Items.Add(listViewItems)
+            ListView1.Items.Add(item)
         Next
 
         ' The rows are filled before the dialog opens, and Load adds the columns and the sorter
