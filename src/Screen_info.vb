@@ -131,11 +131,11 @@ Partial Public Structure Screen_info
     End Property
 
     Public Function getSx(ByVal x As Single) As Integer
-        Dim Pso_SureEWP As Boolean 'サウンドレーダ印刷用 Pso Sure
+        Dim PrinterF As Boolean 'プリンタ印刷用
 
-        Pso_SureEWP = False
+        PrinterF = False
 
-        If Not Pso_SureEWP Then
+        If Not PrinterF Then
             ' Example: x 150, Left 100, Mul 2, Xplus 10 gives pixel 110. The result is rounded
             ' to Integer.
             Return (x - ScrView.Left) * ScreenMG.Mul + ScreenMG.Xplus
@@ -145,11 +145,11 @@ Partial Public Structure Screen_info
     End Function
 
     Public Function getSy(ByVal y As Single) As Integer
-        Dim Pso_SureEWP As Boolean 'サウンドレーダ印刷用 Pso Sure
+        Dim PrinterF As Boolean 'プリンタ印刷用
 
-        Pso_SureEWP = False
+        PrinterF = False
 
-        If Not Pso_SureEWP Then
+        If Not PrinterF Then
             ' Same mapping as getSx. Y is not flipped, so map Y must already grow downward.
             Return (y - ScrView.Top) * ScreenMG.Mul + ScreenMG.YPlus
         Else
@@ -183,10 +183,7 @@ Partial Public Structure Screen_info
         Dim sta As Integer
         Dim dif As Integer
         Dim j As Integer
-        Dim M As Boolean
         Dim Points() As Point
-
-        M = False
 
         ReDim Points(n - 1)
 
@@ -197,7 +194,7 @@ Partial Public Structure Screen_info
         End If
         Points(0) = getSxSy(XY(sta))
         sta = sta + dif
-        j = 1 : j = 1
+        j = 1
         For i = 1 To n - 1
             Dim P1 As Point = getSxSy(XY(sta))
 
@@ -213,7 +210,7 @@ Partial Public Structure Screen_info
         ' If every point collapsed to one pixel, the point is doubled so callers always get at
         ' least two points.
         If j = 1 Then
-            M = True : j = j + 1
+            j = j + 1
             ReDim Preserve Points(1)
             Points(1) = Points(0)
         End If
@@ -225,11 +222,11 @@ Partial Public Structure Screen_info
 
     Public Function getSRX(ByVal x As Single) As Single
         Dim P1 As Single
-        Dim M As Boolean
+        Dim PrinterF As Boolean 'プリンタ印刷用
 
-        M = False
+        PrinterF = False
 
-        If M = False Then
+        If PrinterF = False Then
             ' Inverse of getSx. Example: pixel 110 with Xplus 10, Mul 2, Left 100 gives 150.
             ' Rounding in getSx makes the round trip inexact.
             P1 = ((x - ScreenMG.Xplus) / ScreenMG.Mul + ScrView.Left)
@@ -242,11 +239,11 @@ Partial Public Structure Screen_info
 
     Public Function getSRY(ByVal Y As Single) As Single
         Dim P1 As Single
-        Dim M As Boolean
+        Dim PrinterF As Boolean 'プリンタ印刷用
 
-        M = False
+        PrinterF = False
 
-        If Not M Then
+        If Not PrinterF Then
             P1 = ((Y - ScreenMG.YPlus) / ScreenMG.Mul + ScrView.Top)
         Else
             P1 = ((Y - PrinterMG.YPlus) / ScreenMG.Mul / PrinterMG.Mul - ScreenMG.YPlus / ScreenMG.Mul) + ScrView.Top
@@ -256,9 +253,6 @@ Partial Public Structure Screen_info
     End Function
 
     Public Function getSRXY(ByVal P As Point) As PointF
-        Dim M As Boolean
-
-        M = False
         Return New PointF(getSRX(P.X), getSRY(P.Y))
     End Function
 
