@@ -245,7 +245,6 @@ Public Class Form1
         ' the set of nearby markers changes.
         Static saveNearP As String = ""
         Static mov_FP As Point
-        Dim PN As Integer
         Select Case mousePointingSituation
             Case mousePointingSituations.up
                 ' While locked, hovering leaves the current thumbnails in place.
@@ -260,7 +259,6 @@ Public Class Form1
                     saveNearP = ""
                     selectingFileNumber = -1
                 Else
-                    PN = NearP.Length
                     selectingFileNumber = NearP(0)
                     If saveNearP <> String.Join(",", NearP) Then
                         showMultiThumbnail(e.Location)
@@ -406,9 +404,7 @@ Public Class Form1
 
             End With
 
-            With pictureFileList(NearP(n))
-                showThumbnail(pictureFileList(NearP(n)), picThumbnailBox(n), lblThumbnailTitle(n))
-            End With
+            showThumbnail(pictureFileList(NearP(n)), picThumbnailBox(n), lblThumbnailTitle(n))
         Next
 
         'ラベルの位置計算
@@ -456,10 +452,6 @@ Public Class Form1
         ' RotateFlip changes a bitmap in place, so the clone keeps the stored ThumbsBMP unrotated
         ' for later hovers. picThumbsClear disposes this clone.
         Dim bmp1 As Bitmap = printFile.ThumbsBMP.Clone
-        Dim bwh As Integer
-
-        Dim rot_direction As Single
-
 
         'bmp1を回転
         Select Case printFile.rotation
@@ -472,8 +464,6 @@ Public Class Form1
                 bmp1.RotateFlip(RotateFlipType.Rotate270FlipNone)
 
         End Select
-
-        bwh = bmp1.Height + picLabel.Height
 
         '写真のイメージをピクチャボックスに設定
         With picBox
@@ -490,8 +480,7 @@ Public Class Form1
             .BorderStyle = BorderStyle.FixedSingle
         End With
 
-        rot_direction = printFile.Exif.Direction
-        setThumbnailPosition(printFile.ScreenPosition, picBox, picLabel, rot_direction, 1)
+        setThumbnailPosition(printFile.ScreenPosition, picBox, picLabel, printFile.Exif.Direction, 1)
 
         ' Shown only after positioning, so the box does not appear at its default location first.
         picLabel.Visible = True   '位置決め終わって初めて表示
@@ -963,7 +952,7 @@ Public Class Form1
 
     Private Sub ReadmetxtRToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ReadmetxtRToolStripMenuItem.Click
         Try
-            Dim p As Process = Process.Start(My.Application.Info.DirectoryPath & "\readme.txt")
+            Process.Start(My.Application.Info.DirectoryPath & "\readme.txt")
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try

@@ -47,7 +47,7 @@ Public Class clsPictureBoxDragOrWheelImageChange
         ' The view rectangle is rescaled around the point returned for the cursor. Each distance
         ' to an edge is divided by param, so with WL 40 and param 2 the left edge ends up 20 from
         ' that point.
-        Dim pointSR As PointF = ScrData.getSRXY(New Point(CenterLocation.X, CenterLocation.Y))
+        Dim pointSR As PointF = ScrData.getSRXY(CenterLocation)
         Dim WT As Single = pointSR.Y - ScrData.ScrView.Top
         Dim WB As Single = ScrData.ScrView.Bottom - pointSR.Y
         Dim WL As Single = pointSR.X - ScrData.ScrView.Left

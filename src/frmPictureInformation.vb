@@ -149,7 +149,7 @@ Public Class frmPictureInformation
 
         With pictureFileList(n)
             'Bitmapデータの取得
-            bmp = CType(.ThumbsBMP.Clone(), Bitmap)
+            bmp = .ThumbsBMP.Clone()
 
             'Bitmapの回転・反転
             Select Case (.rotation)
