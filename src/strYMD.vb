@@ -135,11 +135,7 @@ Public Structure strYMD
     ''' </summary>
     Function getTomorrow() As strYMD
         If Not Me.nullFlag Then
-            Dim r As DateTime = New DateTime(Year, Month, Day)
-            With r
-                Dim Answer = .AddDays(1)
-                Return New strYMD(Answer)
-            End With
+            Return New strYMD(New DateTime(Year, Month, Day).AddDays(1))
         Else
             ' -1 selects the Integer constructor, which gives an unset value.
             Return New strYMD(-1)
@@ -151,11 +147,7 @@ Public Structure strYMD
     ''' </summary>
     Function getYesterday() As strYMD
         If Not Me.nullFlag Then
-            Dim r As DateTime = New DateTime(Year, Month, Day)
-            With r
-                Dim Answer = .AddDays(-1)
-                Return New strYMD(Answer)
-            End With
+            Return New strYMD(New DateTime(Year, Month, Day).AddDays(-1))
         Else
             Return New strYMD(-1)
         End If
@@ -173,8 +165,6 @@ Public Structure strYMD
 
         Dim Time2 As DateTime = New DateTime(Time.Year, Time.Month, Time.Day)
         Dim TimeYesterday = Time2.AddDays(-1)
-
-        Time2 = New DateTime(Time.Year, Time.Month, Time.Day)
         Dim timeTomorrow = Time2.AddDays(1)
 
         Dim dateTime = Me.getDateTime
