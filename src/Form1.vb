@@ -558,9 +558,7 @@ Public Class Form1
         Dim mapImage As New Bitmap(picMap.Width, picMap.Height)
         Dim mg As Graphics
 
-        With ScrData
-            .Set_PictureBox_and_CulculateMul(picMap)
-        End With
+        ScrData.Set_PictureBox_and_CulculateMul(picMap)
 
 
         mg = Graphics.FromImage(mapImage)

@@ -159,11 +159,7 @@ Partial Public Structure Screen_info
     End Function
 
     Public Function getSxSy(ByVal Point As PointF, ByRef MapdataMap As clsMapData.strMap_data) As Point
-        Dim P1 As New PointF
-
-        P1 = spatial.Get_Converted_XY(Point, MapdataMap)
-
-        Return getSxSy(P1)
+        Return getSxSy(spatial.Get_Converted_XY(Point, MapdataMap))
     End Function
 
 
