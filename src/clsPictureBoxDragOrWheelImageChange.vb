@@ -27,15 +27,15 @@ Public Class clsPictureBoxDragOrWheelImageChange
             ' image is drawn at (-100, -50) at twice the size, so (100, 50) still lands on (100,
             ' 50).
             Dim drawPoint As New PointF(CenterLocation.X - (CenterLocation.X * param),
-                                      CenterLocation.Y - (CenterLocation.Y * param))
+                                        CenterLocation.Y - (CenterLocation.Y * param))
             Dim drawSize As New SizeF(.Width * param, .Height * param)
 
             Dim rect As New Rectangle(New Point(CInt(drawPoint.X), CInt(drawPoint.Y)), New Size(CInt(drawSize.Width), CInt(drawSize.Height)))
-            If .Image IsNot Nothing Then g.DrawImage(.Image, rect)
 
             ' The old image is disposed only after DrawImage has read it; swapping these steps
             ' would draw from a disposed bitmap.
             If Not (.Image Is Nothing) Then
+                g.DrawImage(.Image, rect)
                 .Image.Dispose()
             End If
             .Image = canvas

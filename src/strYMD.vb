@@ -135,7 +135,7 @@ Public Structure strYMD
     ''' </summary>
     Function getTomorrow() As strYMD
         If Not Me.nullFlag Then
-            Return New strYMD(New DateTime(Year, Month, Day).AddDays(1))
+            Return New strYMD(getDateTime().AddDays(1))
         Else
             ' -1 selects the Integer constructor, which gives an unset value.
             Return New strYMD(-1)
@@ -147,7 +147,7 @@ Public Structure strYMD
     ''' </summary>
     Function getYesterday() As strYMD
         If Not Me.nullFlag Then
-            Return New strYMD(New DateTime(Year, Month, Day).AddDays(-1))
+            Return New strYMD(getDateTime().AddDays(-1))
         Else
             Return New strYMD(-1)
         End If
